@@ -12,6 +12,7 @@ Public Class Form1
     End Sub
 
     Private Sub Form1_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        If Not Runtime.InteropServices.Marshal.IsComObject(eng) Then Return
         Runtime.InteropServices.Marshal.ReleaseComObject(eng)
         Runtime.InteropServices.Marshal.ReleaseComObject(ctrl)
         Runtime.InteropServices.Marshal.ReleaseComObject(file)

@@ -26,4 +26,11 @@ Public Class Form1Tests
         End Using
     End Sub
 
+    <Fact>
+    Sub CloseDisposesForm()
+        Dim form As New CutImage.Form1
+        form.Show()
+        form.Close()
+        Assert.True(form.IsDisposed)
+    End Sub
 End Class
