@@ -32,6 +32,8 @@ Public Class Form1
         Dim mem As MemoryStream = New MemoryStream(buf)
 
         ' FromStream needs mem open as long as the image is shown, so it is not disposed here.
+        Dim shown As Image = PictureBox1.Image
         PictureBox1.Image = Image.FromStream(mem)
+        If shown IsNot Nothing Then shown.Dispose()
     End Sub
 End Class
